@@ -18,7 +18,7 @@ Module Module1
     Dim iCount As Integer
     Dim lintFileCount As Integer
 
-    Private Declare Function MoveFile& Lib "kernel32" Alias "MoveFileA" (ByVal lpExistingFileName$, ByVal lpNewFileName$, ByVal bFailIfExists&)
+    Private Declare Function MoveFile% Lib "kernel32" Alias "MoveFileA" (ByVal lpExistingFileName$, ByVal lpNewFileName$)
 
     Dim xmlDoc As New DOMDocument30
 
@@ -80,6 +80,7 @@ Module Module1
 
             'Copying Records
             bSuccess = APIFileCopy(lstSourcePath, lstDestnPath, True)
+            If Not bSuccess Then ErrorDescription("Could not move " & lstSourcePath & " to " & lstDestnPath, "Checking First File for moveing")
 
             iCount = iCount + 1
             ' Dir without an argument continues the listing started by Dir(lstSource) above, so no
@@ -97,7 +98,7 @@ Module Module1
 
         Dim result As Long
 
-        result = MoveFile(src, dest, FailIfDestExists)
+        result = MoveFile(src, dest)
 
         APIFileCopy = result > 0
     End Function

@@ -3,7 +3,7 @@
 #include <stdio.h>
 #include <unistd.h>
 
-long long MoveFileA(const char *existing, const char *target, long long failIfExists)
+int MoveFileA(const char *existing, const char *target)
 {
     if (access(target, F_OK) == 0)
         return 0;

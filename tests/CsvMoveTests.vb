@@ -40,6 +40,10 @@ Public Class CsvMoveTests
         Assert.Equal(2, Files("destination").Length)
         Assert.Single(Files("source"))
         Assert.False(File.Exists(Path.Combine(folder, "ErrorLog.txt")))
+        Directory.Delete(Path.Combine(folder, "destination"), True)
+        Run("2")
+        Assert.Single(Files("source"))
+        Assert.Contains("Could not move", File.ReadAllText(Path.Combine(folder, "ErrorLog.txt")))
     End Sub
 
     <Fact>
