@@ -96,11 +96,7 @@ Module Module1
 
     Public Function APIFileCopy(ByVal src As String, ByVal dest As String, ByVal FailIfDestExists As Boolean) As Boolean
 
-        Dim result As Long
-
-        result = MoveFile(src, dest)
-
-        APIFileCopy = result > 0
+        APIFileCopy = MoveFile(src, dest) > 0
     End Function
 
     Public Sub ErrorDescription(ByVal Erordesc, ByVal ErSource)
