@@ -105,7 +105,6 @@ Module Module1
         Dim FileName As String
 
         objFileSys = New Scripting.FileSystemObject
-        objFile = New Scripting.FileSystemObject
 
         FileName = "ErrorLog.txt"
 
