@@ -79,7 +79,7 @@ Module Module1
             End If
 
             'Copying Records
-            bSuccess = APIFileCopy(lstSourcePath, lstDestnPath, True)
+            bSuccess = APIFileMove(lstSourcePath, lstDestnPath, True)
             If Not bSuccess Then ErrorDescription("Could not move " & lstSourcePath & " to " & lstDestnPath, "Checking First File for moveing")
 
             iCount = iCount + 1
@@ -94,9 +94,9 @@ Module Module1
 
     End Sub
 
-    Public Function APIFileCopy(ByVal src As String, ByVal dest As String, ByVal FailIfDestExists As Boolean) As Boolean
+    Public Function APIFileMove(ByVal src As String, ByVal dest As String, ByVal FailIfDestExists As Boolean) As Boolean
 
-        APIFileCopy = MoveFile(src, dest) > 0
+        APIFileMove = MoveFile(src, dest) > 0
     End Function
 
     Public Sub ErrorDescription(ByVal Erordesc, ByVal ErSource)
